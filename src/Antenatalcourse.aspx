@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" EnableEventValidation="false" CodeFile="AntenatalCourse.aspx.vb" Culture="en-GB" Inherits="EMR_AntenatalCourse" %>
+<%@ Page Language="VB" AutoEventWireup="false" EnableEventValidation="false" CodeBehind="AntenatalCourse.aspx.vb" Culture="en-GB" Inherits="EMR_AntenatalCourse" %>
 
 <!DOCTYPE html>
 
