@@ -36,7 +36,7 @@ start_site() {
     echo $! > "$RUN/mono.pid"
     nginx -p "$ROOT/" -c host/nginx.conf -e run/error.log
     for _ in $(seq 1 120); do
-        curl -s -o /dev/null "http://127.0.0.1:$port/Antenatalcourse.aspx" && return 0
+        curl -sf -o /dev/null "http://127.0.0.1:$port/Antenatalcourse.aspx" && return 0
         sleep 1
     done
     echo "the site did not start; see $RUN" >&2

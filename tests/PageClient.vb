@@ -6,6 +6,9 @@ Imports System.Net
 Public Class PageClient
     Private Shared ReadOnly Http As New HttpClient()
     Public Shared ReadOnly SiteUrl As String = If(Environment.GetEnvironmentVariable("SITE_URL"), "http://127.0.0.1:8081/")
+    'The site's own connection string, from src/web.config'
+    Public Shared ReadOnly ConnectionString As String = XDocument.Load(IO.Path.Combine(AppContext.BaseDirectory, "../../../../src/web.config")).
+        Descendants("add").Single(Function(e) e.Attribute("name")?.Value = "EMR").Attribute("connectionString").Value
     Public Url As String
     Public Html As String
     Public Fields As New Dictionary(Of String, String)
@@ -59,6 +62,31 @@ Public Class PageClient
         End If
         Take(Http.PostAsync(Url, New FormUrlEncodedContent(form)).Result.Content.ReadAsStringAsync().Result)
     End Sub
+
+    'Fills the entry row's dates and clicks its tick'
+    Public Sub AddRow(ByVal courseDate As String, ByVal returnVisit As String)
+        SetField("txtfooterdate", courseDate)
+        SetField("txtFooterReturnVisit", returnVisit)
+        Post(imageButton:=Button("imgAdd"))
+    End Sub
+
+    'Clicks Save as the browser's script manager does, as a partial postback of the buttons' panel; returns the delta'
+    Public Function SavePartial() As String
+        Dim form As New Dictionary(Of String, String)(Fields)
+        form("__EVENTTARGET") = "btSave"
+        form("ScriptManager1") = "updButtons|btSave"
+        form("__ASYNCPOST") = "true"
+        Dim request As New HttpRequestMessage(HttpMethod.Post, Url) With {.Content = New FormUrlEncodedContent(form)}
+        request.Headers.Add("X-MicrosoftAjax", "Delta=true")
+        Return Http.SendAsync(request).Result.Content.ReadAsStringAsync().Result
+    End Function
+
+    'Asks the page method GetGestAge as the date picker does; returns its answer, Nothing for none'
+    Public Shared Function GetGestAge(ByVal patientNo As String, ByVal courseDate As String) As String
+        Dim json As String = "{""PatientNo"":""" & patientNo & """,""Coursedate"":""" & courseDate & """}"
+        Dim response As String = Http.PostAsync(SiteUrl & "Antenatalcourse.aspx/GetGestAge", New StringContent(json, Text.Encoding.UTF8, "application/json")).Result.Content.ReadAsStringAsync().Result
+        Return Text.Json.JsonDocument.Parse(response).RootElement.GetProperty("d").GetString()
+    End Function
 
     'The name of the row's image button (imgEdit, imgDelete) in the n-th grid row, or the entry row's imgAdd'
     Public Function Button(ByVal id As String, Optional ByVal row As Integer = 0) As String
