@@ -472,6 +472,8 @@ Partial Class EMR_AntenatalCourse
                 If objAntenatal.SaveAntenatalCouse(opConsultDTO, ANDTO) = True Then
                     RunScript("ShowError('Info','Data saved successfully');")
                     LoadAntenatalCourse()
+                    updPanel1.Update()
+                    UpdatePanel1.Update()
                 Else
                     RunScript("ShowError('Error','Failed to save details');")
                 End If

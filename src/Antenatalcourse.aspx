@@ -11,6 +11,9 @@
     <link href="../CSS/NSStyle.css" rel="stylesheet" type="text/css" />
     <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css" rel="stylesheet" />
     <link rel="stylesheet" href="../css/EMRPatientRecord.css" type="text/css" />
+    <script type="text/javascript" src="../jqueryui/jquery.min.js"></script>
+    <script type="text/javascript" src="../jqueryui/jquery-ui.min.js"></script>
+    <script type="text/javascript" src="../Scripts/AntenatalCourse.js"></script>
   
     <script type="text/javascript" language="javascript">
         function ClickPrint() {
