@@ -62,7 +62,7 @@ Public Class PageTests
         Assert.Contains(">120/80</td>", page.Html)
         For Each id As String In {"thGestAgeD", "thliquorstatus", "thOdema", "thSignature", "thHighRisk", "tdGestAgeD", "tdliquorState", "tdOdema", "tdSignature", "tdHighrisk",
                                   "tdfooterGestAgeD", "tdfooterLiqstatus", "tdfooterOdema", "tdfooterSignature", "tdfooterHighRisks"}
-            Assert.DoesNotContain("_" & id & """", page.Html)
+            Assert.DoesNotMatch("_" & id & "[""_]", page.Html)
         Next
     End Sub
 
