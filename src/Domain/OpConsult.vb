@@ -22,13 +22,9 @@ Namespace Cylaza.Mediware.CAS.Domain
 
         Friend Function GetOpConsultation(ByVal con As NpgsqlConnection, ByVal tran As NpgsqlTransaction, ByVal strVisitNo As String, ByVal strPatientNo As String, ByVal strDoctorCode As String) As OpConsultDto
             Dim dto As New OpConsultDto With {.VisitSlNo = strVisitNo, .PatientNo = strPatientNo, .DoctorCode = strDoctorCode}
-            Dim dt As DataTable = DataAccess.Fill(con, tran, "SELECT opn_key, user_code, visit_date FROM op_consult WHERE visit_slno = @visitno AND pt_no = @ptno AND doctor_code = @docode ORDER BY opn_key",
+            Dim dt As DataTable = DataAccess.Fill(con, tran, "SELECT opn_key FROM op_consult WHERE visit_slno = @visitno AND pt_no = @ptno AND doctor_code = @docode ORDER BY opn_key",
                                                   "visitno", If(strVisitNo, ""), "ptno", If(strPatientNo, ""), "docode", If(strDoctorCode, ""))
-            If dt.Rows.Count > 0 Then
-                dto.OpnKey = dt.Rows(0).Item("opn_key")
-                If Not IsDBNull(dt.Rows(0).Item("user_code")) Then dto.UserCode = dt.Rows(0).Item("user_code")
-                If Not IsDBNull(dt.Rows(0).Item("visit_date")) Then dto.VisitDate = dt.Rows(0).Item("visit_date")
-            End If
+            If dt.Rows.Count > 0 Then dto.OpnKey = dt.Rows(0).Item("opn_key")
             Return dto
         End Function
 
