@@ -354,6 +354,8 @@ Partial Class EMR_AntenatalCourse
         End If
 
         If e.Item.ItemType = System.Web.UI.WebControls.ListItemType.Footer Then
+            'a rebuilt entry row holds no row being edited'
+            hidMode.Value = ""
             Dim tdfooterGestAgeD As HtmlTableCell = CType(e.Item.FindControl("tdfooterGestAgeD"), HtmlTableCell)
             Dim tdfooterLiqstatus As HtmlTableCell = CType(e.Item.FindControl("tdfooterLiqstatus"), HtmlTableCell)
             Dim tdfooterOdema As HtmlTableCell = CType(e.Item.FindControl("tdfooterOdema"), HtmlTableCell)

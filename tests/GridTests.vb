@@ -29,6 +29,12 @@ Public Class GridTests
         page.Post(imageButton:=page.Button("imgAdd"))
         Assert.Equal({"01/12/2026", "08/12/2026"}, page.Values("hidDate"))
         Assert.Equal({"110/70", ""}, page.Values("hidBP"))
+
+        'A delete rebuilds the entry row, which ends the edit: its tick then adds a new row'
+        page.Post(imageButton:=page.Button("imgEdit", 1))
+        page.Post(imageButton:=page.Button("imgDelete", 0))
+        page.AddRow("15/12/2026", "29/12/2026")
+        Assert.Equal({"08/12/2026", "15/12/2026"}, page.Values("hidDate"))
     End Sub
 
     <Fact>
