@@ -19,27 +19,27 @@ Partial Class EMR_AntenatalCourse
     End Sub
     Sub InitialiseRepeater()
         'Code to initialise a row in the repeater'
-        Dim dttSecondPartBigData As New DataTable
-        dttSecondPartBigData.Columns.Add("AC_DATE")
-        dttSecondPartBigData.Columns.Add("AC_GESTAGE")
-        dttSecondPartBigData.Columns.Add("AC_GESTAGEU")
-        dttSecondPartBigData.Columns.Add("AC_FUNDALHT")
-        dttSecondPartBigData.Columns.Add("AC_BP")
-        dttSecondPartBigData.Columns.Add("AC_URINESUG")
-        dttSecondPartBigData.Columns.Add("AC_HB")
-        dttSecondPartBigData.Columns.Add("AC_PRESENTN")
-        dttSecondPartBigData.Columns.Add("AC_FH")
-        dttSecondPartBigData.Columns.Add("ACC_LIQUORSTATE")
-        dttSecondPartBigData.Columns.Add("AC_ODEMAFT")
-        dttSecondPartBigData.Columns.Add("AND_RETVISIT")
-        dttSecondPartBigData.Columns.Add("AC_SIGN")
-        dttSecondPartBigData.Columns.Add("AC_HRISK")
-        dttSecondPartBigData.Columns.Add("AC_WEIGHT")
-        dttSecondPartBigData.Columns.Add("AC_COMM")
-        dttSecondPartBigData.Columns.Add("Removed")
-        dttSecondPartBigData.Columns.Add("Saved")
+        Dim dttCourseDetail As New DataTable
+        dttCourseDetail.Columns.Add("AC_DATE")
+        dttCourseDetail.Columns.Add("AC_GESTAGE")
+        dttCourseDetail.Columns.Add("AC_GESTAGEU")
+        dttCourseDetail.Columns.Add("AC_FUNDALHT")
+        dttCourseDetail.Columns.Add("AC_BP")
+        dttCourseDetail.Columns.Add("AC_URINESUG")
+        dttCourseDetail.Columns.Add("AC_HB")
+        dttCourseDetail.Columns.Add("AC_PRESENTN")
+        dttCourseDetail.Columns.Add("AC_FH")
+        dttCourseDetail.Columns.Add("ACC_LIQUORSTATE")
+        dttCourseDetail.Columns.Add("AC_ODEMAFT")
+        dttCourseDetail.Columns.Add("AND_RETVISIT")
+        dttCourseDetail.Columns.Add("AC_SIGN")
+        dttCourseDetail.Columns.Add("AC_HRISK")
+        dttCourseDetail.Columns.Add("AC_WEIGHT")
+        dttCourseDetail.Columns.Add("AC_COMM")
+        dttCourseDetail.Columns.Add("Removed")
+        dttCourseDetail.Columns.Add("Saved")
 
-        rptCourseDetail.DataSource = dttSecondPartBigData
+        rptCourseDetail.DataSource = dttCourseDetail
         rptCourseDetail.DataBind()
         RunScript("setDatePicker();")
     End Sub
@@ -108,26 +108,26 @@ Partial Class EMR_AntenatalCourse
 
     End Sub
     Protected Sub rptCourseDetail_ItemCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.RepeaterCommandEventArgs) Handles rptCourseDetail.ItemCommand
-        Dim dttSecondPartBigData As New DataTable
-        dttSecondPartBigData.Columns.Add("AC_DATE")
-        dttSecondPartBigData.Columns.Add("AC_GESTAGE")
-        dttSecondPartBigData.Columns.Add("AC_GESTAGEU")
-        dttSecondPartBigData.Columns.Add("AC_FUNDALHT")
-        dttSecondPartBigData.Columns.Add("AC_BP")
-        dttSecondPartBigData.Columns.Add("AC_URINESUG")
-        dttSecondPartBigData.Columns.Add("AC_HB")
-        dttSecondPartBigData.Columns.Add("AC_PRESENTN")
-        dttSecondPartBigData.Columns.Add("AC_FH")
-        dttSecondPartBigData.Columns.Add("ACC_LIQUORSTATE")
-        dttSecondPartBigData.Columns.Add("AC_ODEMAFT")
-        dttSecondPartBigData.Columns.Add("AND_RETVISIT")
-        dttSecondPartBigData.Columns.Add("AC_SIGN")
-        dttSecondPartBigData.Columns.Add("AC_HRISK")
-        dttSecondPartBigData.Columns.Add("AC_WEIGHT")
-        dttSecondPartBigData.Columns.Add("AC_COMM")
-        dttSecondPartBigData.Columns.Add("Removed")
-        dttSecondPartBigData.Columns.Add("Saved")
-        dttSecondPartBigData.Columns.Add("AC_SLNO")
+        Dim dttCourseDetail As New DataTable
+        dttCourseDetail.Columns.Add("AC_DATE")
+        dttCourseDetail.Columns.Add("AC_GESTAGE")
+        dttCourseDetail.Columns.Add("AC_GESTAGEU")
+        dttCourseDetail.Columns.Add("AC_FUNDALHT")
+        dttCourseDetail.Columns.Add("AC_BP")
+        dttCourseDetail.Columns.Add("AC_URINESUG")
+        dttCourseDetail.Columns.Add("AC_HB")
+        dttCourseDetail.Columns.Add("AC_PRESENTN")
+        dttCourseDetail.Columns.Add("AC_FH")
+        dttCourseDetail.Columns.Add("ACC_LIQUORSTATE")
+        dttCourseDetail.Columns.Add("AC_ODEMAFT")
+        dttCourseDetail.Columns.Add("AND_RETVISIT")
+        dttCourseDetail.Columns.Add("AC_SIGN")
+        dttCourseDetail.Columns.Add("AC_HRISK")
+        dttCourseDetail.Columns.Add("AC_WEIGHT")
+        dttCourseDetail.Columns.Add("AC_COMM")
+        dttCourseDetail.Columns.Add("Removed")
+        dttCourseDetail.Columns.Add("Saved")
+        dttCourseDetail.Columns.Add("AC_SLNO")
 
         Dim r As DataRow
         Dim slnoFromgrid As Integer = 0
@@ -150,11 +150,11 @@ Partial Class EMR_AntenatalCourse
                 End If
 
                 hold = Nothing
-                ' Scenario 2: Get the details from the existing rows and add that  to the Secondpart table'
+                ' Scenario 2: Get the details from the existing rows and add that  to the dttCourseDetail table'
 
                 With rptCourseDetail
                     For i As Integer = 0 To rptCourseDetail.Items.Count - 1
-                        r = dttSecondPartBigData.NewRow
+                        r = dttCourseDetail.NewRow
                         r.Item("AC_DATE") = CType(.Items(i).FindControl("hidDate"), HtmlInputHidden).Value
                         r.Item("AC_GESTAGE") = CType(.Items(i).FindControl("hidGestAgeD"), HtmlInputHidden).Value
                         r.Item("AC_GESTAGEU") = CType(.Items(i).FindControl("hidGestAgeU"), HtmlInputHidden).Value
@@ -174,18 +174,18 @@ Partial Class EMR_AntenatalCourse
                         r.Item("Removed") = CType(.Items(i).FindControl("hidRemoved"), HtmlInputHidden).Value
                         r.Item("Saved") = CType(.Items(i).FindControl("hidSaved"), HtmlInputHidden).Value
                         r.Item("AC_SLNO") = CType(.Items(i).FindControl("hidItemSlno"), HtmlInputHidden).Value
-                        dttSecondPartBigData.Rows.Add(r)
+                        dttCourseDetail.Rows.Add(r)
                         slnoFromgrid = r.Item("AC_SLNO")
                     Next
                 End With
 
                 ' Scenario 3: Add the new values entered by the staffs and insert this value in the table'
                 Dim hold1 As Control = rptCourseDetail.Controls.Item(rptCourseDetail.Controls.Count - 1).Controls.Item(0)
-                If Not dttSecondPartBigData.Select("AC_SLNO='" & CType(hold1.FindControl("hidfooterItemSlno"), HtmlInputHidden).Value & "'").Count = 0 Or hidMode.Value = "E" Then
+                If Not dttCourseDetail.Select("AC_SLNO='" & CType(hold1.FindControl("hidfooterItemSlno"), HtmlInputHidden).Value & "'").Count = 0 Or hidMode.Value = "E" Then
                     hidMode.Value = ""
-                    r = dttSecondPartBigData.Select("AC_SLNO='" & CType(hold1.FindControl("hidfooterItemSlno"), HtmlInputHidden).Value & "'").FirstOrDefault()
+                    r = dttCourseDetail.Select("AC_SLNO='" & CType(hold1.FindControl("hidfooterItemSlno"), HtmlInputHidden).Value & "'").FirstOrDefault()
                 Else
-                    r = dttSecondPartBigData.NewRow
+                    r = dttCourseDetail.NewRow
                     r.Item("AC_SLNO") = slnoFromgrid + 1
                     r.Item("Saved") = "F"
                     r.Item("Removed") = "F"
@@ -207,11 +207,11 @@ Partial Class EMR_AntenatalCourse
                     r.Item("AC_HRISK") = CType(.FindControl("txtFooterHighrisk"), HtmlInputText).Value
                     r.Item("AC_WEIGHT") = CType(.FindControl("txtfooterWeight"), HtmlInputText).Value
                     r.Item("AC_COMM") = CType(.FindControl("txtFooterComments"), HtmlInputText).Value
-                    If dttSecondPartBigData.Select("AC_SLNO='" & CType(hold1.FindControl("hidfooterItemSlno"), HtmlInputHidden).Value & "'").Count = 0 Then
-                        dttSecondPartBigData.Rows.Add(r)
+                    If dttCourseDetail.Select("AC_SLNO='" & CType(hold1.FindControl("hidfooterItemSlno"), HtmlInputHidden).Value & "'").Count = 0 Then
+                        dttCourseDetail.Rows.Add(r)
                     End If
-                    dttSecondPartBigData.AcceptChanges()
-                    rptCourseDetail.DataSource = dttSecondPartBigData
+                    dttCourseDetail.AcceptChanges()
+                    rptCourseDetail.DataSource = dttCourseDetail
                     rptCourseDetail.DataBind()
                     Me.ViewState("Added") = "Y"
                     rptCourseDetail.Controls.Item(rptCourseDetail.Controls.Count - 1).Controls.Item(0).FindControl("txtfooterdate").Focus()
@@ -223,7 +223,7 @@ Partial Class EMR_AntenatalCourse
                 ' Set the matching colums into the footer columns and change the value of addrow to edit in the button'
                 hidMode.Value = "E"
                 With rptCourseDetail
-                    dttSecondPartBigData.Clear()
+                    dttCourseDetail.Clear()
                     For i As Integer = 0 To rptCourseDetail.Items.Count - 1
                         If e.CommandArgument = CType(.Items(i).FindControl("hidItemSlno"), HtmlInputHidden).Value Then
                             With rptCourseDetail.Controls.Item(rptCourseDetail.Controls.Count - 1).Controls.Item(0)
@@ -252,13 +252,13 @@ Partial Class EMR_AntenatalCourse
                 RunScript("setDatePicker();")
             Case "DeleteRow"
                 'scenario : The delete control is clicked. '
-                'Scenario : 1  Add the above data in the dttsecondpart table except the values passed from the command eventargs
+                'Scenario : 1  Add the above data in the dttCourseDetail table except the values passed from the command eventargs
 
                 With rptCourseDetail
-                    dttSecondPartBigData.Clear()
+                    dttCourseDetail.Clear()
                     For i As Integer = 0 To rptCourseDetail.Items.Count - 1
                         If e.CommandArgument <> CType(.Items(i).FindControl("hidItemSlno"), HtmlInputHidden).Value Or CType(.Items(i).FindControl("hidSaved"), HtmlInputHidden).Value = "T" Then
-                            r = dttSecondPartBigData.NewRow
+                            r = dttCourseDetail.NewRow
                             slnoFromgrid = slnoFromgrid + 1
                             r.Item("AC_SLNO") = slnoFromgrid
                             r.Item("AC_DATE") = CType(.Items(i).FindControl("hidDate"), HtmlInputHidden).Value
@@ -284,12 +284,12 @@ Partial Class EMR_AntenatalCourse
                             Else
                                 r.Item("Removed") = CType(.Items(i).FindControl("hidRemoved"), HtmlInputHidden).Value
                             End If
-                            dttSecondPartBigData.Rows.Add(r)
+                            dttCourseDetail.Rows.Add(r)
 
                         End If
                     Next
-                    dttSecondPartBigData.AcceptChanges()
-                    rptCourseDetail.DataSource = dttSecondPartBigData
+                    dttCourseDetail.AcceptChanges()
+                    rptCourseDetail.DataSource = dttCourseDetail
                     rptCourseDetail.DataBind()
                     rptCourseDetail.Controls.Item(rptCourseDetail.Controls.Count - 1).Controls.Item(0).FindControl("txtfooterdate").Focus()
                     RunScript("setDatePicker();")
