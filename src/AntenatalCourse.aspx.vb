@@ -11,7 +11,6 @@ Partial Class EMR_AntenatalCourse
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not IsPostBack Then
-            Dim objGen As New GenFunction
             InitialiseRepeater()
             LoadAntenatalCourse()
             RunScript("setDatePicker();")
@@ -47,7 +46,6 @@ Partial Class EMR_AntenatalCourse
         Dim objAntenatalBLL As New Cylaza.Mediware.CAS.Domain.AntenatalBLL
         Dim opConsultDTO As New OpConsultDto
         Dim opConsultBLL As New OpConsultBLL
-        Dim DiagBLL As New DiagnosisBLL
         Dim objGen As New GenFunction
         Dim dttAntenatal As New DataTable
         Dim dtCourse As New DataTable
@@ -149,7 +147,6 @@ Partial Class EMR_AntenatalCourse
                     Exit Select
                 End If
 
-                hold = Nothing
                 ' Scenario 2: Get the details from the existing rows and add that  to the dttCourseDetail table'
 
                 With rptCourseDetail
@@ -217,7 +214,6 @@ Partial Class EMR_AntenatalCourse
                     rptCourseDetail.Controls.Item(rptCourseDetail.Controls.Count - 1).Controls.Item(0).FindControl("txtfooterdate").Focus()
                     RunScript("setDatePicker();")
                 End With
-                hold1 = Nothing
             Case "EditRow"
                 'Scenario : The edit control is clicked. '
                 ' Set the matching colums into the footer columns and change the value of addrow to edit in the button'
@@ -381,7 +377,6 @@ Partial Class EMR_AntenatalCourse
     Sub SaveCourseDetails()
         Dim opConsultDTO As New OpConsultDto
         Dim objGen As New GenFunction
-        Dim dttAntenatal As New DataTable
         Dim ACDTO As New AntenatalCourseDTO
         Dim ANDTO As New AntenatalDTO
         Dim objAntenatal As New Cylaza.Mediware.CAS.Domain.AntenatalBLL
@@ -389,8 +384,7 @@ Partial Class EMR_AntenatalCourse
         Try
 
             Dim visitdate As System.DateTime
-            Dim strvisitdate As String = Request.Item("VisitDate")
-            Call objGen.ConvertToDate(strvisitdate, visitdate, "dd/MM/yyyy")
+            Call objGen.ConvertToDate(Request.Item("VisitDate"), visitdate, "dd/MM/yyyy")
             'Scenario : Count the number of rows present in the Repeater.From the repeater get the values and insert into Antenatal table
             ' There is no concept of updating the Antenatal table. Only inserts happen in the Antenatal table'
             If rptCourseDetail.Items.Count > 0 Then
@@ -505,7 +499,6 @@ Partial Class EMR_AntenatalCourse
                 Exit Sub
             End If
         End If
-        hold = Nothing
         RunScript("setDatePicker();")
     End Sub
 

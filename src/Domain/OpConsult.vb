@@ -30,7 +30,4 @@ Namespace Cylaza.Mediware.CAS.Domain
 
     End Class
 
-    Public Class DiagnosisBLL
-    End Class
-
 End Namespace
