@@ -465,7 +465,7 @@ Partial Class EMR_AntenatalCourse
                 End With
                 'Call the save function to save data in db'
 
-                If objAntenatal.SaveAntenatalCouse(opConsultDTO, ANDTO) = True Then
+                If objAntenatal.SaveAntenatalCourse(opConsultDTO, ANDTO) = True Then
                     RunScript("ShowError('Info','Data saved successfully');")
                     LoadAntenatalCourse()
                     updPanel1.Update()

@@ -68,7 +68,7 @@ Namespace Cylaza.Mediware.CAS.Domain
         End Function
 
         'Saves the visit's consultation (made when missing), its antenatal notes and its course rows in one transaction'
-        Public Function SaveAntenatalCouse(ByVal opConsult As OpConsultDto, ByVal antenatal As AntenatalDTO) As Boolean
+        Public Function SaveAntenatalCourse(ByVal opConsult As OpConsultDto, ByVal antenatal As AntenatalDTO) As Boolean
             Try
                 Using con As NpgsqlConnection = DataAccess.OpenConnection(), tran As NpgsqlTransaction = con.BeginTransaction()
                     Dim opnKey As Integer = New OpConsultBLL().GetOpConsultation(con, tran, opConsult.VisitSlNo, opConsult.PatientNo, opConsult.DoctorCode).OpnKey
@@ -101,7 +101,7 @@ Namespace Cylaza.Mediware.CAS.Domain
                 End Using
                 Return True
             Catch ex As Exception
-                Call New Cylaza.Mediware.CAS.Core.GenFunction().AddToLogFile("Method : SaveAntenatalCouse , Exception: " & ex.Message, ex, "", "")
+                Call New Cylaza.Mediware.CAS.Core.GenFunction().AddToLogFile("Method : SaveAntenatalCourse , Exception: " & ex.Message, ex, "", "")
                 Return False
             End Try
         End Function
