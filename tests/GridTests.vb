@@ -1,6 +1,6 @@
 Imports Xunit
 
-'Jobs 3, 4 and 5 of the page: add, edit and delete course rows; and Save seen as the browser's partial postback'
+'Add, edit and delete course rows; and Save seen as the browser's partial postback'
 Public Class GridTests
 
     <Fact>

@@ -1,7 +1,7 @@
 Imports Xunit
 Imports Npgsql
 
-'Jobs 1, 2, 6 and 7 of the page: open, hide columns, save, gestational age'
+'Opening a visit, hidden columns, Save and the gestational age page method'
 Public Class PageTests
 
     <Fact>
